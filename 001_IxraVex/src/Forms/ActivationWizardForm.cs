@@ -13,10 +13,8 @@ using System.Linq;
 using System.Windows.Forms;
 using DevExpress.LookAndFeel;
 using System.Data;
-using DevExpress.XtraBars.Ribbon.Gallery;
 using DevExpress.XtraBars;
 using DevExpress.Utils.Behaviors;
-using DevExpress.XtraBars.Helpers;
 
 namespace IxraVex.Forms
 {
@@ -66,6 +64,15 @@ namespace IxraVex.Forms
         private DevExpress.LookAndFeel.DefaultLookAndFeel defaultLookAndFeel;
         #endregion
 
+        public ActivationWizardForm(BravaVio bravaVio, UIType uiType, string productURL, object xtraTabFormReference)
+        {
+            BravaVio = bravaVio;
+            UIType = uiType;
+            this.productURL = productURL;
+            XtraTabFormReference = xtraTabFormReference;
+            InitializeComponent();
+        }
+
         #region Forms Events
         private void ActivationWizard_Load(object sender, System.EventArgs e) // called when the form is loaded. Checks the license info and displays the welcome screen
         {
@@ -100,8 +107,7 @@ namespace IxraVex.Forms
                 }
                 else
                 {
-                    if (BravaVio.AllowTrial)
-                        lblTrialInfo.Visible = true;
+                    lblTrialInfo.Visible = BravaVio.AllowTrial;
                     lblDaysLeft.Text = string.Format(BravaVioShared.Strings.ActivationWizardForm_ActivationWizard_Load_You_have__0__days_left_in_your_subscription_, BravaVio.TrialDaysLeft);
                 }
 

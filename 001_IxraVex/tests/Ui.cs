@@ -1,0 +1,90 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using IxraVex.Enums;
+using IxraVex.Example;
+using IxraVex.Forms;
+using Microsoft.Win32;
+using Xunit;
+
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace IxraVex.Tests
+{
+    /// <summary>
+    /// Opens the forms as a host does and works them as a user does: real buttons are clicked, and
+    /// a WinForms timer answers each message box or dialog that opens meanwhile.
+    /// </summary>
+    internal static class Ui
+    {
+        public static BravaVio NewProduct(string name, BravaVio.LicensingMode mode, bool allowTrial = true, string serials = null)
+        {
+            Registry.CurrentUser.DeleteSubKeyTree(@"Software\" + name.Replace(" ", ""), false);
+            if (serials != null)
+                Registry.CurrentUser.CreateSubKey(@"Software\" + name.Replace(" ", "")).SetValue("Serial", serials);
+            return new BravaVio(name, "2.1", mode, allowTrial, 30, Environment.GetEnvironmentVariable("LICENCE_SERVER"));
+        }
+
+        public static ActivationWizardForm OpenWizard(BravaVio product)
+        {
+            ActivationWizardForm wizard = new ActivationWizardForm(product, UIType.Standard, "https://www.example.com/", new Host());
+            wizard.Show();
+            Application.DoEvents();
+            return wizard;
+        }
+
+        public static T Get<T>(object owner, string field)
+        {
+            return (T)owner.GetType().GetField(field, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(owner);
+        }
+
+        public static object Call(object owner, string method)
+        {
+            return owner.GetType().GetMethod(method, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(owner, null);
+        }
+
+        public static void Click(Control root, string text)
+        {
+            Button button = Descendants(root).OfType<Button>().First(b => b.Text == text && b.Visible);
+            button.PerformClick();
+            Application.DoEvents();
+        }
+
+        public static IEnumerable<Control> Descendants(Control root)
+        {
+            return root.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(Descendants(c)));
+        }
+
+        /// <summary>
+        /// Runs the action; each form that opens meanwhile is handed to answer. Gives back the text
+        /// of each, a message box's message included.
+        /// </summary>
+        public static List<string> Answering(Action<Form> answer, Action action)
+        {
+            List<string> texts = new List<string>();
+            List<Form> known = Application.OpenForms.Cast<Form>().ToList();
+            Timer timer = new Timer { Interval = 50 };
+            timer.Tick += (sender, e) =>
+            {
+                foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Visible && !known.Contains(f)).ToList())
+                {
+                    known.Add(form);
+                    texts.Add(form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance)?.GetValue(form) as string ?? form.Text);
+                    answer(form);
+                }
+            };
+            timer.Start();
+            try
+            {
+                action();
+            }
+            finally
+            {
+                timer.Dispose();
+            }
+            return texts;
+        }
+    }
+}
