@@ -18,7 +18,7 @@ namespace IxraVex.Classes
 
         public override bool Equals(object o)
         {
-            return Username.Equals(o);
+            return Username.Equals((o as User)?.Username);
         }
         public override string ToString()
         {
@@ -35,7 +35,7 @@ namespace IxraVex.Classes
 
         public int CompareTo(object o)
         {
-            return Username.CompareTo(o);
+            return Username.CompareTo((o as User)?.Username);
         }
     }
 }

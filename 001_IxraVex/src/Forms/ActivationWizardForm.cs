@@ -488,19 +488,16 @@ namespace IxraVex.Forms
                 // upper-cased machine name in both ID and Name.
                 if (BravaVio.Mode == BravaVio.LicensingMode.Network && GetAvailableLicenses() > 0)
                 {
-                    // If this machine already holds a seat, the handler returns here without
-                    // calling RegisterSerial.
-                    if (System.Linq.Enumerable.FirstOrDefault(LicenseData.LicensedObjects, (x2) => x2.ID == Environment.MachineName.ToUpper() && x2.Name == Environment.MachineName.ToUpper()) != null)
-                        return;
-
-                    LicenseData.LicensedObjects.Add(new BravaVio.LicensedObject()
-                    {
-                        Type = BravaVio.LicensedObjectType.Network,
-                        Name = Environment.MachineName.ToUpper(),
-                        ID = Environment.MachineName.ToUpper(),
-                        DBName = "",
-                        SerialNumber = txtSerial.Text.Trim()
-                    });
+                    // If this machine already holds a seat, no second one is added.
+                    if (System.Linq.Enumerable.FirstOrDefault(LicenseData.LicensedObjects, (x2) => x2.ID == Environment.MachineName.ToUpper() && x2.Name == Environment.MachineName.ToUpper()) == null)
+                        LicenseData.LicensedObjects.Add(new BravaVio.LicensedObject()
+                        {
+                            Type = BravaVio.LicensedObjectType.Network,
+                            Name = Environment.MachineName.ToUpper(),
+                            ID = Environment.MachineName.ToUpper(),
+                            DBName = "",
+                            SerialNumber = txtSerial.Text.Trim()
+                        });
                 }
 
                 // RegisterSerial receives LicenseData together with all seat changes made in the
