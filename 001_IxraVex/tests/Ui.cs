@@ -27,9 +27,9 @@ namespace IxraVex.Tests
             return new BravaVio(name, "2.1", mode, allowTrial, 30, Environment.GetEnvironmentVariable("LICENCE_SERVER"));
         }
 
-        public static ActivationWizardForm OpenWizard(BravaVio product)
+        public static ActivationWizardForm OpenWizard(BravaVio product, string productURL = "https://www.example.com/")
         {
-            ActivationWizardForm wizard = new ActivationWizardForm(product, UIType.Standard, "https://www.example.com/", new Host());
+            ActivationWizardForm wizard = new ActivationWizardForm(product, UIType.Standard, productURL, new Host());
             wizard.Show();
             Application.DoEvents();
             return wizard;
@@ -45,6 +45,15 @@ namespace IxraVex.Tests
             return owner.GetType().GetMethod(method, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(owner, null);
         }
 
+        /// <summary>
+        /// Raises a control's event as a mouse would, e.g. "OnDoubleClick".
+        /// </summary>
+        public static void Raise(Control control, string method)
+        {
+            typeof(Control).GetMethod(method, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { EventArgs.Empty });
+            Application.DoEvents();
+        }
+
         public static void Click(Control root, string text)
         {
             Button button = Descendants(root).OfType<Button>().First(b => b.Text == text && b.Visible);
@@ -58,7 +67,7 @@ namespace IxraVex.Tests
         }
 
         /// <summary>
-        /// Runs the action; each form that opens meanwhile is handed to answer. Gives back the text
+        /// Runs the action; each modal form that opens meanwhile is handed to answer. Gives back the text
         /// of each, a message box's message included.
         /// </summary>
         public static List<string> Answering(Action<Form> answer, Action action)
@@ -68,7 +77,7 @@ namespace IxraVex.Tests
             Timer timer = new Timer { Interval = 50 };
             timer.Tick += (sender, e) =>
             {
-                foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Visible && !known.Contains(f)).ToList())
+                foreach (Form form in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible && !known.Contains(f)).ToList())
                 {
                     known.Add(form);
                     texts.Add(form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance)?.GetValue(form) as string ?? form.Text);
