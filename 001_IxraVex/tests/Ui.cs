@@ -21,9 +21,10 @@ namespace IxraVex.Tests
     {
         public static BravaVio NewProduct(string name, BravaVio.LicensingMode mode, bool allowTrial = true, string serials = null)
         {
-            Registry.CurrentUser.DeleteSubKeyTree(@"Software\" + name.Replace(" ", ""), false);
+            string key = @"Software\" + name.Replace(" ", "");
+            Registry.CurrentUser.DeleteSubKeyTree(key, false);
             if (serials != null)
-                Registry.CurrentUser.CreateSubKey(@"Software\" + name.Replace(" ", "")).SetValue("Serial", serials);
+                Registry.CurrentUser.CreateSubKey(key).SetValue("Serial", serials);
             return new BravaVio(name, "2.1", mode, allowTrial, 30, Environment.GetEnvironmentVariable("LICENCE_SERVER"));
         }
 

@@ -72,6 +72,12 @@ Namespace Global.IxraVex
             End Get
         End Property
 
+        Private ReadOnly Property CurrentSerial As String
+            Get
+                Return Serial.Split(";"c).LastOrDefault(Function(s) s <> "")
+            End Get
+        End Property
+
         ''' <summary>
         ''' The trial runs from the first time it is asked for; that date is stored then. A stored
         ''' date that can't be read leaves no trial.
@@ -112,7 +118,7 @@ Namespace Global.IxraVex
         Public Sub RefreshLicensingData(ByVal Force As Boolean)
             If m_Data IsNot Nothing AndAlso Not Force Then Return
             m_Data = Nothing
-            Dim strSerial As String = Serial.Split(";"c).LastOrDefault(Function(s) s <> "")
+            Dim strSerial As String = CurrentSerial
             If strSerial Is Nothing Then Return
             Try
                 m_Data = GetLicensingDataForSerial(strSerial)
@@ -129,7 +135,7 @@ Namespace Global.IxraVex
 
         Public Function ApplyRenewalCode(ByVal Code As String) As Boolean
             Try
-                m_Data = Ask("renew", Serial.Split(";"c).LastOrDefault(Function(s) s <> ""), "<renewal" & Attribute("code", Code) & "/>")
+                m_Data = Ask("renew", CurrentSerial, "<renewal" & Attribute("code", Code) & "/>")
                 Return True
             Catch ex As Exception
                 Return False
@@ -146,8 +152,9 @@ Namespace Global.IxraVex
             Catch ex As Exception
                 Return False
             End Try
-            If Array.IndexOf(Serial.Split(";"c), m_Data.Serial) < 0 Then
-                WriteRegStr(RegistryHive.CurrentUser, RegistryKey, "Serial", If(Serial = "", "", Serial & ";") & m_Data.Serial, True)
+            Dim strSerials As String = Serial
+            If Array.IndexOf(strSerials.Split(";"c), m_Data.Serial) < 0 Then
+                WriteRegStr(RegistryHive.CurrentUser, RegistryKey, "Serial", If(strSerials = "", "", strSerials & ";") & m_Data.Serial, True)
             End If
             Return True
         End Function

@@ -31,8 +31,8 @@ Public Class BravaVioTests
 
     <Fact>
     Public Sub StoredSerialIsNotLicensedWhenRefusedOrUnreachable()
+        Dim objProduct As IxraVex.BravaVio = NewProduct("Test Licensed")
         Store("Test Licensed", "Serial", "AAAA;BBBB")
-        Dim objProduct As New IxraVex.BravaVio("Test Licensed", "1.0", IxraVex.BravaVio.LicensingMode.Licensed, True, 30, Environment.GetEnvironmentVariable("LICENCE_SERVER"))
         Assert.Equal("AAAA;BBBB", objProduct.Serial)
         Assert.False(objProduct.IsLicensed())
         Assert.Equal(0, objProduct.LicenseDaysLeft)
