@@ -71,7 +71,8 @@ Module BasicFunctions
         objCrypto.Key = arrKey
 
         Dim objEncrypter As ICryptoTransform = objCrypto.CreateEncryptor()
-        ASCIISafeReturn = ByteArrayToString(objEncrypter.TransformFinalBlock(arrEncryptMe, 0, arrEncryptMe.Length))
+        ' The ciphertext keeps one character per byte (Latin-1), so no byte is lost to the code page.
+        ASCIISafeReturn = Encoding.GetEncoding(28591).GetString(objEncrypter.TransformFinalBlock(arrEncryptMe, 0, arrEncryptMe.Length))
 
         ' ASCIISafe hex-encodes the ciphertext string, doubling its length. Decrypt must be given
         ' the same flag.
@@ -92,7 +93,7 @@ Module BasicFunctions
         End If
 
         Dim strReturn As String = Input
-        arrDecryptMe = StringToByteArray(Input)
+        arrDecryptMe = Encoding.GetEncoding(28591).GetBytes(Input)
 
         ' The decryptor is built once from arrIV and arrKey and then reused by every later call,
         ' so later changes to either field never reach Decrypt. Encrypt builds a fresh encryptor
@@ -136,7 +137,7 @@ Module BasicFunctions
         For intC = 1 To Len(Input)
             ' A code below 16 is padded to two digits, so codes 10 and 255 give "0AFF". DecodeHex
             ' relies on two digits per character.
-            strForReturn = Hex(Asc(Mid(Input, intC, 1)))
+            strForReturn = Hex(AscW(Mid(Input, intC, 1)))
             If Len(strForReturn) = 1 Then 'Needs an extra zero at the beginning. Handle that here so the bytes don't flow together confusingly.
                 strForReturn = "0" & strForReturn
             End If
@@ -159,7 +160,7 @@ Module BasicFunctions
             lstBytes.Add(Convert.ToByte(Input.Substring(intC, 2), 16))
         Next
 
-        Return ByteArrayToString(lstBytes.ToArray())
+        Return Encoding.GetEncoding(28591).GetString(lstBytes.ToArray())
     End Function
 #End Region
 
@@ -967,12 +968,12 @@ Module BasicFunctions
     Friend Function GetServerFromPad(ByVal PADPath As String) As String
         'Attempts to find the server name in a PAD file.
         Dim strPAD As String
-        strPAD = IO.File.OpenText(PADPath).ReadToEnd
+        strPAD = IO.File.ReadAllText(PADPath)
         Dim intStart As Integer
         intStart = InStr(strPAD, "<server>", CompareMethod.Text)
 
         Dim strTemp As String
-        strTemp = Mid(strPAD, intStart + 6, Len(strPAD))
+        strTemp = Mid(strPAD, intStart + 8, Len(strPAD))
         Dim intEnd As Integer
         intEnd = InStr(strTemp, "</server>", CompareMethod.Text)
         strTemp = Mid(strTemp, 1, intEnd - 1)
@@ -1113,10 +1114,10 @@ Module BasicFunctions
         Dim intStart As Integer
         Dim intEnd As Integer
         Dim strTemp As String
-        strTemp = IO.File.OpenText(PADPath).ReadToEnd
+        strTemp = IO.File.ReadAllText(PADPath)
         intStart = InStr(strTemp, "<database>", CompareMethod.Text)
-        strTemp = Mid(strTemp, intStart + 6, Len(strTemp))
-        intEnd = InStr(strTemp, "</server>", CompareMethod.Text)
+        strTemp = Mid(strTemp, intStart + 10, Len(strTemp))
+        intEnd = InStr(strTemp, "</database>", CompareMethod.Text)
         strTemp = Mid(strTemp, 1, intEnd - 1)
         Return (strTemp)
     End Function

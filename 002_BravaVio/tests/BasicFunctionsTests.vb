@@ -32,4 +32,15 @@ Public Class BasicFunctionsTests
         Assert.True(BravaVio.DateIsNothing(New DateTimeOffset()))
         Assert.False(BravaVio.DateIsNothing(DateTimeOffset.Now))
     End Sub
+
+    <Fact>
+    Public Sub PadFileGivesTheServerAndDatabaseBetweenTheirTags()
+        Dim strPAD As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(strPAD, "<pad><database>Sales</database><server>srv1</server></pad>")
+        Assert.Equal("SRV1\", BravaVio.GetServerFromPad(strPAD))
+        Assert.Equal("Sales", BravaVio.GetDatabaseNameFromPad(strPAD))
+        IO.File.WriteAllText(strPAD, "<pad><server>srv1</server><database>Sales</database></pad>")
+        Assert.Equal("Sales", BravaVio.GetDatabaseNameFromPad(strPAD))
+        IO.File.Delete(strPAD)
+    End Sub
 End Class
