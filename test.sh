@@ -14,7 +14,7 @@ for _ in $(seq 50); do (echo > "/dev/tcp/127.0.0.1/$PORT") 2> /dev/null && break
 
 RUNNER="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 rm -f test-results.xml
-xvfb-run -a mono "$RUNNER" 002_BravaVio/tests/bin/Debug/net48/BravaVio.Tests.dll 001_IxraVex/tests/bin/Debug/net48/IxraVex.Tests.dll -xml test-results.xml
+xvfb-run -a mono "$RUNNER" BravaVio/tests/bin/Debug/net48/BravaVio.Tests.dll IxraVex/tests/bin/Debug/net48/IxraVex.Tests.dll -xml test-results.xml
 export RUNNER_EXIT=$?
 
 python3 - <<'PY'
