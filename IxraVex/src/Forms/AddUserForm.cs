@@ -9,7 +9,6 @@ using System.Linq;
 using DevExpress.XtraEditors.Controls;
 using DevExpress.XtraEditors.Repository;
 using DevExpress.XtraBars;
-using Ribbon = DevExpress.XtraBars.Ribbon;
 using DevExpress.XtraBars.Ribbon;
 using IxraVex.Classes;
 using IxraVex.Enums;
@@ -23,23 +22,23 @@ namespace IxraVex.Forms
         /// <summary>
         /// Fixed at construction; decides the window icon on Load.
         /// </summary>
-        private readonly UIType _uIType;
+        private readonly UIType _uiType;
 
         private readonly List<User> _users;
 
         private IContainer components;
 
-        private RibbonPage RibbonPage;
+        private RibbonPage ribbonPage;
 
-        private RibbonControl bottomRibbonControl;
+        private RibbonControl ribbonControl;
 
-        private RibbonControl topRibbonControlDev;
+        private RibbonControl emptyRibbonControl;
 
         private SimpleButton btnOK;
 
         private SimpleButton btnCancel;
 
-        private LabelControl labelControl1;
+        private LabelControl lblUser;
 
         protected internal ComboBoxEdit cbUser;
 
@@ -49,7 +48,7 @@ namespace IxraVex.Forms
         public AddUserForm(UIType uiType, List<User> users)
         {
             InitializeComponent();
-            _uIType = uiType;
+            _uiType = uiType;
             _users = users;
 
         }
@@ -60,11 +59,11 @@ namespace IxraVex.Forms
 
             // default(UIType) is the enum's zero value; any mode other than it or Keystroke leaves
             // the designer icon in place.
-            if (_uIType == default(UIType))
+            if (_uiType == default(UIType))
             {
                 Icon = (Icon)LocalizedResources.ResourceStrings.GetFirstIcon();
             }
-            else if (_uIType == UIType.Keystroke)
+            else if (_uiType == UIType.Keystroke)
             {
                 Icon = (Icon)LocalizedResources.ResourceStrings.GetSecondIcon();
             }
@@ -141,68 +140,68 @@ namespace IxraVex.Forms
         //initializes components
         private void InitializeComponent()
         {
-            RibbonPage = new Ribbon.RibbonPage();
-            bottomRibbonControl = new Ribbon.RibbonControl();
-            topRibbonControlDev = new Ribbon.RibbonControl();
+            ribbonPage = new RibbonPage();
+            ribbonControl = new RibbonControl();
+            emptyRibbonControl = new RibbonControl();
             btnOK = new DevExpress.XtraEditors.SimpleButton();
             btnCancel = new DevExpress.XtraEditors.SimpleButton();
-            labelControl1 = new DevExpress.XtraEditors.LabelControl();
+            lblUser = new DevExpress.XtraEditors.LabelControl();
             cbUser = new DevExpress.XtraEditors.ComboBoxEdit();
-            ((System.ComponentModel.ISupportInitialize)bottomRibbonControl).BeginInit();
-            ((System.ComponentModel.ISupportInitialize)topRibbonControlDev).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)ribbonControl).BeginInit();
+            ((System.ComponentModel.ISupportInitialize)emptyRibbonControl).BeginInit();
             ((System.ComponentModel.ISupportInitialize)cbUser.Properties).BeginInit();
             SuspendLayout();
             // 
-            // RibbonPage
+            // ribbonPage
             // 
-            RibbonPage.Name = GetResourceString(3166);
-            RibbonPage.Text = GetResourceString(3166);
+            ribbonPage.Name = GetResourceString(3166);
+            ribbonPage.Text = GetResourceString(3166);
             // 
-            // bottomRibbonControl
+            // ribbonControl
             // 
-            bottomRibbonControl.DrawGroupCaptions = DefaultBoolean.False;
-            bottomRibbonControl.DrawGroupsBorderMode = DefaultBoolean.False;
-            bottomRibbonControl.ExpandCollapseItem.Id = 0;
-            ((BarItems)bottomRibbonControl.Items).AddRange(new BarItem[] { bottomRibbonControl.ExpandCollapseItem });
-            bottomRibbonControl.Location = new Point(0, 0);
-            bottomRibbonControl.MaxItemId = 1;
-            bottomRibbonControl.Name = GetResourceString(1924);
-            bottomRibbonControl.PopupShowMode = (PopupShowMode)2;
-            bottomRibbonControl.RibbonStyle = (RibbonControlStyle)7;
-            bottomRibbonControl.ShowApplicationButton = DefaultBoolean.False;
-            bottomRibbonControl.ShowCategoryInCaption = false;
-            bottomRibbonControl.ShowDisplayOptionsMenuButton = DefaultBoolean.True;
-            bottomRibbonControl.ShowExpandCollapseButton = DefaultBoolean.False;
-            bottomRibbonControl.ShowPageHeadersInFormCaption = DefaultBoolean.False;
-            bottomRibbonControl.ShowPageHeadersMode = (ShowPageHeadersMode)1;
-            bottomRibbonControl.ShowQatLocationSelector = false;
-            bottomRibbonControl.ShowToolbarCustomizeItem = false;
-            bottomRibbonControl.Size = new Size(382, 49);
-            bottomRibbonControl.Toolbar.ShowCustomizeItem = false;
-            bottomRibbonControl.ToolbarLocation = RibbonQuickAccessToolbarLocation.Hidden;
+            ribbonControl.DrawGroupCaptions = DefaultBoolean.False;
+            ribbonControl.DrawGroupsBorderMode = DefaultBoolean.False;
+            ribbonControl.ExpandCollapseItem.Id = 0;
+            ribbonControl.Items.AddRange(new BarItem[] { ribbonControl.ExpandCollapseItem });
+            ribbonControl.Location = new Point(0, 0);
+            ribbonControl.MaxItemId = 1;
+            ribbonControl.Name = GetResourceString(1924);
+            ribbonControl.PopupShowMode = PopupShowMode.Inplace;
+            ribbonControl.RibbonStyle = RibbonControlStyle.OfficeUniversal;
+            ribbonControl.ShowApplicationButton = DefaultBoolean.False;
+            ribbonControl.ShowCategoryInCaption = false;
+            ribbonControl.ShowDisplayOptionsMenuButton = DefaultBoolean.True;
+            ribbonControl.ShowExpandCollapseButton = DefaultBoolean.False;
+            ribbonControl.ShowPageHeadersInFormCaption = DefaultBoolean.False;
+            ribbonControl.ShowPageHeadersMode = ShowPageHeadersMode.Hide;
+            ribbonControl.ShowQatLocationSelector = false;
+            ribbonControl.ShowToolbarCustomizeItem = false;
+            ribbonControl.Size = new Size(382, 49);
+            ribbonControl.Toolbar.ShowCustomizeItem = false;
+            ribbonControl.ToolbarLocation = RibbonQuickAccessToolbarLocation.Hidden;
             // 
-            // topRibbonControlDev
+            // emptyRibbonControl
             // 
-            topRibbonControlDev.DrawGroupCaptions = DefaultBoolean.False;
-            topRibbonControlDev.DrawGroupsBorderMode = DefaultBoolean.False;
-            topRibbonControlDev.ExpandCollapseItem.Id = 0;
-            ((BarItems)topRibbonControlDev.Items).AddRange(new BarItem[] { topRibbonControlDev.ExpandCollapseItem });
-            topRibbonControlDev.Location = new Point(0, 49);
-            topRibbonControlDev.MaxItemId = 1;
-            topRibbonControlDev.Name = GetResourceString(3316);
-            topRibbonControlDev.PopupShowMode = (PopupShowMode)2;
-            topRibbonControlDev.RibbonStyle = (RibbonControlStyle)7;
-            topRibbonControlDev.ShowApplicationButton = DefaultBoolean.False;
-            topRibbonControlDev.ShowCategoryInCaption = false;
-            topRibbonControlDev.ShowDisplayOptionsMenuButton = DefaultBoolean.True;
-            topRibbonControlDev.ShowExpandCollapseButton = DefaultBoolean.False;
-            topRibbonControlDev.ShowPageHeadersInFormCaption = DefaultBoolean.False;
-            topRibbonControlDev.ShowPageHeadersMode = (ShowPageHeadersMode)1;
-            topRibbonControlDev.ShowQatLocationSelector = false;
-            topRibbonControlDev.ShowToolbarCustomizeItem = false;
-            topRibbonControlDev.Size = new Size(382, 0);
-            topRibbonControlDev.Toolbar.ShowCustomizeItem = false;
-            topRibbonControlDev.ToolbarLocation = RibbonQuickAccessToolbarLocation.Hidden;
+            emptyRibbonControl.DrawGroupCaptions = DefaultBoolean.False;
+            emptyRibbonControl.DrawGroupsBorderMode = DefaultBoolean.False;
+            emptyRibbonControl.ExpandCollapseItem.Id = 0;
+            emptyRibbonControl.Items.AddRange(new BarItem[] { emptyRibbonControl.ExpandCollapseItem });
+            emptyRibbonControl.Location = new Point(0, 49);
+            emptyRibbonControl.MaxItemId = 1;
+            emptyRibbonControl.Name = GetResourceString(3316);
+            emptyRibbonControl.PopupShowMode = PopupShowMode.Inplace;
+            emptyRibbonControl.RibbonStyle = RibbonControlStyle.OfficeUniversal;
+            emptyRibbonControl.ShowApplicationButton = DefaultBoolean.False;
+            emptyRibbonControl.ShowCategoryInCaption = false;
+            emptyRibbonControl.ShowDisplayOptionsMenuButton = DefaultBoolean.True;
+            emptyRibbonControl.ShowExpandCollapseButton = DefaultBoolean.False;
+            emptyRibbonControl.ShowPageHeadersInFormCaption = DefaultBoolean.False;
+            emptyRibbonControl.ShowPageHeadersMode = ShowPageHeadersMode.Hide;
+            emptyRibbonControl.ShowQatLocationSelector = false;
+            emptyRibbonControl.ShowToolbarCustomizeItem = false;
+            emptyRibbonControl.Size = new Size(382, 0);
+            emptyRibbonControl.Toolbar.ShowCustomizeItem = false;
+            emptyRibbonControl.ToolbarLocation = RibbonQuickAccessToolbarLocation.Hidden;
             // 
             // btnOK
             // 
@@ -222,18 +221,18 @@ namespace IxraVex.Forms
             btnCancel.Text = GetResourceString(3394);
             btnCancel.Click += new EventHandler(btnCancel_Click);
             // 
-            // labelControl1
+            // lblUser
             // 
-            labelControl1.Location = new Point(0, 71);
-            labelControl1.Name = GetResourceString(1956);
-            labelControl1.Size = new Size(26, 13);
-            labelControl1.TabIndex = 6;
-            labelControl1.Text = GetResourceString(3412);
+            lblUser.Location = new Point(0, 71);
+            lblUser.Name = GetResourceString(1956);
+            lblUser.Size = new Size(26, 13);
+            lblUser.TabIndex = 6;
+            lblUser.Text = GetResourceString(3412);
             // 
             // cbUser
             // 
             cbUser.Location = new Point(53, 68);
-            cbUser.MenuManager = bottomRibbonControl;
+            cbUser.MenuManager = ribbonControl;
             cbUser.Name = GetResourceString(3426);
             cbUser.Properties.Buttons.AddRange(new EditorButton[] { new EditorButton(ButtonPredefines.Combo) });
             cbUser.Properties.Sorted = true;
@@ -247,21 +246,21 @@ namespace IxraVex.Forms
             AutoScaleMode = AutoScaleMode.Font;
             ClientSize = new Size(382, 150);
             Controls.Add(cbUser);
-            Controls.Add(labelControl1);
+            Controls.Add(lblUser);
             Controls.Add(btnCancel);
             Controls.Add(btnOK);
-            Controls.Add(topRibbonControlDev);
-            Controls.Add(bottomRibbonControl);
+            Controls.Add(emptyRibbonControl);
+            Controls.Add(ribbonControl);
             FormBorderStyle = FormBorderStyle.FixedSingle;
             MaximizeBox = false;
             MinimizeBox = false;
             Name = GetResourceString(3442);
-            Ribbon = bottomRibbonControl;
+            Ribbon = ribbonControl;
             StartPosition = FormStartPosition.CenterParent;
             Text = GetResourceString(3442);
             Load += new EventHandler(AddUserForm_Load);
-            ((System.ComponentModel.ISupportInitialize)bottomRibbonControl).EndInit();
-            ((System.ComponentModel.ISupportInitialize)topRibbonControlDev).EndInit();
+            ((System.ComponentModel.ISupportInitialize)ribbonControl).EndInit();
+            ((System.ComponentModel.ISupportInitialize)emptyRibbonControl).EndInit();
             ((System.ComponentModel.ISupportInitialize)cbUser.Properties).EndInit();
             ResumeLayout(false);
             PerformLayout();
