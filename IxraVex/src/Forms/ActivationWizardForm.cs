@@ -76,7 +76,6 @@ namespace IxraVex.Forms
         #region Forms Events
         private void ActivationWizard_Load(object sender, System.EventArgs e) // called when the form is loaded. Checks the license info and displays the welcome screen
         {
-            UIType uiType;
             int page;
             BaseWizardPage wizardPage;
 
@@ -91,10 +90,9 @@ namespace IxraVex.Forms
 
                 // Only Standard and Keystroke UI types change the icon. Any other type keeps the
                 // default icon.
-                uiType = UIType;
-                if (uiType == UIType.Standard)
+                if (UIType == UIType.Standard)
                     this.Icon = (System.Drawing.Icon)LocalizedResources.ResourceStrings.GetFirstIcon();
-                else if (uiType == UIType.Keystroke)
+                else if (UIType == UIType.Keystroke)
                     this.Icon = (System.Drawing.Icon)LocalizedResources.ResourceStrings.GetSecondIcon();
 
                 // When the product is licensed, the label shows licence days left. Otherwise it
@@ -124,7 +122,7 @@ namespace IxraVex.Forms
                 }
 
                 if (BravaVio.Mode == BravaVio.LicensingMode.Licensed)
-                    ((BaseWizardPage)userPage).Visible = true;
+                    userPage.Visible = true;
             }
             catch (Exception ex)
             {
@@ -148,7 +146,7 @@ namespace IxraVex.Forms
             curLines = BravaVio.Serial.Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries);
 
             lstSerials.Items.Clear();
-            lstSerials.Items.AddRange(curLines.ToArray());
+            lstSerials.Items.AddRange(curLines);
         }
 
         /// <summary>
@@ -201,13 +199,13 @@ namespace IxraVex.Forms
             e.PrevButton.Location = new System.Drawing.Point(e.PrevButton.Location.X - e.PrevButton.Size.Width, e.PrevButton.Location.Y);
         }
 
-        private void wizardControl_SelectedPageChanging(object o, WizardPageChangingEventArgs x)
+        private void wizardControl_SelectedPageChanging(object sender, WizardPageChangingEventArgs e)
         {
             #region route forward
             // Leaving the welcome page forward resets the route. Every WizardPage other than the
             // serial page is hidden. Pages that are not WizardPage instances keep their current
             // visibility.
-            if (x.PrevPage == welcomePage && x.Direction == Direction.Forward)
+            if (e.PrevPage == welcomePage && e.Direction == Direction.Forward)
             {
                 foreach (object panel in wizardControl.Pages)
                 {
@@ -221,24 +219,24 @@ namespace IxraVex.Forms
             // seat assignment, and Network and Enterprise modes go to completion. This runs on
             // every page change, not only when moving forward.
             if (BravaVio.Mode == BravaVio.LicensingMode.Licensed)
-                ((BaseWizardPage)userPage).Visible = true;
+                userPage.Visible = true;
             else if (BravaVio.Mode == BravaVio.LicensingMode.Network)
-                ((BaseWizardPage)completionPage).Visible = true;
+                completionPage.Visible = true;
             else if (BravaVio.Mode == BravaVio.LicensingMode.Enterprise)
-                ((BaseWizardPage)completionPage).Visible = true;
+                completionPage.Visible = true;
 
             // Moving forward from the serial page is blocked on blank input or when CheckSerial
             // fails. Moving backward never validates.
-            if (x.PrevPage == serialPage && x.Direction == Direction.Forward)
+            if (e.PrevPage == serialPage && e.Direction == Direction.Forward)
             {
                 if (txtSerial.Text.Trim() == "")
                 {
-                    x.Cancel = true; // nothing entered, stay on the page
+                    e.Cancel = true; // nothing entered, stay on the page
                     return;
                 }
 
                 if (!CheckSerial())
-                    x.Cancel = true;
+                    e.Cancel = true;
             }
             #endregion
         }
@@ -252,7 +250,6 @@ namespace IxraVex.Forms
         private bool CheckSerial()
         {
             bool valid = false;
-            DateTimeOffset date;
 
             #region Check serial
             try
@@ -306,12 +303,10 @@ namespace IxraVex.Forms
             }
 
             // A year of 1900 is treated as an unset date and replaced with the current time.
-            date = LicenseData.InstallDate;
-            if (date.Year == 1900)
+            if (LicenseData.InstallDate.Year == 1900)
                 LicenseData.InstallDate = DateTimeOffset.Now;
 
-            date = LicenseData.LastVerificationDate;
-            if (date.Year == 1900)
+            if (LicenseData.LastVerificationDate.Year == 1900)
                 LicenseData.LastVerificationDate = DateTimeOffset.Now;
 
             // The user page is filled only in Licensed mode, because it is shown only in that
@@ -366,7 +361,7 @@ namespace IxraVex.Forms
         /// check happens after the dialog closes, so a full licence lets the user pick a user and
         /// then silently drops the choice.
         /// </summary>
-        private void addUserButton_OnClick(object sender, EventArgs e)
+        private void btnAddUser_Click(object sender, EventArgs e)
         {
             AddUserForm auf = new AddUserForm(this.UIType, GetExistingSerialUsers());
 
@@ -383,7 +378,7 @@ namespace IxraVex.Forms
 
             // The same user may hold only one seat per database. Both user name and database name
             // are compared without regard to case.
-            if (System.Linq.Enumerable.FirstOrDefault(LicenseData.LicensedObjects, (s) => s.Name.ToLower() == user.Username.ToLower() && s.DBName.ToLower() == sDBName.ToLower()) != null)
+            if (LicenseData.LicensedObjects.FirstOrDefault((s) => s.Name.ToLower() == user.Username.ToLower() && s.DBName.ToLower() == sDBName.ToLower()) != null)
             {
                 MessageBox.Show(string.Format(BravaVioShared.Strings.ActivationWizardForm_btnAddUser_Click_The_user__0__has_already_been_activated_for_the_database__1_, user.Username, sDBName), APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 return;
@@ -411,8 +406,7 @@ namespace IxraVex.Forms
         {
             var propinfo = control.GetType().GetProperty(strVar);
 
-            object result = propinfo.GetValue(control, null);
-            return result;
+            return propinfo.GetValue(control, null);
         }
 
         /// <summary>
@@ -425,7 +419,7 @@ namespace IxraVex.Forms
 
             object dataSource = GetPropertyValue(XtraTabFormReference, GetStringResource(362));
 
-            System.Linq.Enumerable.ToList(GetPropertyValue(dataSource, GetStringResource(376)) as object[]).ForEach((o) =>
+            (GetPropertyValue(dataSource, GetStringResource(376)) as object[]).ToList().ForEach((o) =>
             {
                 lstUsers.Add(new User()
                 {
@@ -489,7 +483,7 @@ namespace IxraVex.Forms
                 if (BravaVio.Mode == BravaVio.LicensingMode.Network && GetAvailableLicenses() > 0)
                 {
                     // If this machine already holds a seat, no second one is added.
-                    if (System.Linq.Enumerable.FirstOrDefault(LicenseData.LicensedObjects, (x2) => x2.ID == Environment.MachineName.ToUpper() && x2.Name == Environment.MachineName.ToUpper()) == null)
+                    if (LicenseData.LicensedObjects.FirstOrDefault((s) => s.ID == Environment.MachineName.ToUpper() && s.Name == Environment.MachineName.ToUpper()) == null)
                         LicenseData.LicensedObjects.Add(new BravaVio.LicensedObject()
                         {
                             Type = BravaVio.LicensedObjectType.Network,
@@ -838,7 +832,7 @@ namespace IxraVex.Forms
             this.btnAddUser.Size = new System.Drawing.Size(75, 23);
             this.btnAddUser.TabIndex = 3;
             this.btnAddUser.Text = GetStringResource(2680);
-            this.btnAddUser.Click += new System.EventHandler(this.addUserButton_OnClick);
+            this.btnAddUser.Click += new System.EventHandler(this.btnAddUser_Click);
             // 
             // lblDurationCaption
             // 
