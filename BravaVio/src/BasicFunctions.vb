@@ -23,7 +23,7 @@ Module BasicFunctions
     Private intReserved As Integer
     Private objDecryptor As ICryptoTransform
 
-#Region "Constructors"
+#Region "Dates"
     ''' <summary>
     ''' Any date in year 1 or year 1900 counts as no date, not only January 1. For example, 15 June
     ''' 1900 returns True.
@@ -273,7 +273,6 @@ Module BasicFunctions
         End Select
 
         Dim objKey As RegistryKey = Nothing
-        Dim strParts() As String
 
         Try
             arrReturn = Nothing
@@ -281,8 +280,6 @@ Module BasicFunctions
             ' A missing key or value yields an empty array, but any exception, such as a value
             ' that isn't binary, yields Nothing. Callers must handle both.
             If objKey IsNot Nothing Then
-                strParts = objKey.GetValueNames()
-
                 arrReturn = CType(objKey.GetValue(ValueName), Byte())
             End If
 
@@ -598,29 +595,29 @@ Module BasicFunctions
     Friend Sub CreateEventLog(ByVal AppName As String, ByVal Message As String, ByVal Type As EventLogEntryType)
         'Tries to create an event source for the app. If it fails, use the default source. Some machines don't allow event source creation.
         Try
-            Dim blnReboot As Boolean
-            blnReboot = False
+            Dim blnWrite As Boolean
+            blnWrite = False
 
             ' SourceExists can throw without enough rights. The outer Catch then drops the entry
             ' silently.
             If EventLog.SourceExists(AppName) = False Then
                 Try
                     EventLog.CreateEventSource(AppName, "BravaVio")
-                    blnReboot = True
+                    blnWrite = True
                 Catch ex As Exception
                     'Failed to create the event log.
                 End Try
                 ' If the source couldn't be created, the entry goes under the fixed source name
-                ' instead. blnReboot ends True on every path, so a write is always attempted.
-                If blnReboot = False Then
+                ' instead. blnWrite ends True on every path, so a write is always attempted.
+                If blnWrite = False Then
                     AppName = "BravaVio"
-                    blnReboot = True
+                    blnWrite = True
                 End If
             Else
-                blnReboot = True
+                blnWrite = True
             End If
 
-            If blnReboot = True Then
+            If blnWrite = True Then
                 EventLog.WriteEntry(AppName, Message, Type)
             End If
 
@@ -720,7 +717,7 @@ Module BasicFunctions
 
                 For Each objField In objFields
                     If objField.GetValue(ACTFM.o8IJLVT7nLh2IVR923k).GetType.ToString = "System.String" Then
-                        strConnectionString = objField.GetValue(ACTFM.o8IJLVT7nLh2IVR923k).ToString.ToString.Replace("Data Source=""", "")
+                        strConnectionString = objField.GetValue(ACTFM.o8IJLVT7nLh2IVR923k).ToString.Replace("Data Source=""", "")
                         Return strConnectionString
                     End If
                 Next
