@@ -7,7 +7,7 @@ using DevExpress.Utils;
 
 namespace DevExpress.XtraBars
 {
-    public enum PopupShowMode { Default, Classic, Inplace = 2 }
+    public enum PopupShowMode { Default, Inplace }
 
     public class BarItem
     {
@@ -21,9 +21,9 @@ namespace DevExpress.XtraBars
 
 namespace DevExpress.XtraBars.Ribbon
 {
-    public enum RibbonControlStyle { Default, OfficeUniversal = 7 }
+    public enum RibbonControlStyle { Default, OfficeUniversal }
 
-    public enum ShowPageHeadersMode { Default, Hide = 1 }
+    public enum ShowPageHeadersMode { Default, Hide }
 
     public enum RibbonQuickAccessToolbarLocation { Default, Above, Below, Hidden }
 
